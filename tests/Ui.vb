@@ -28,8 +28,10 @@ Public Class Ui
     ''' </summary>
     Private Shared ReadOnly work As New Concurrent.BlockingCollection(Of Action)
     Private Shared ui_thread As Thread
+    Private Shared stuck As Boolean
 
     Public Sub Run(ByVal body As Action)
+        If stuck Then Throw New TimeoutException("An earlier window did not return.")
         If ui_thread Is Nothing Then
             ui_thread = New Thread(Sub()
                                        For Each item As Action In work.GetConsumingEnumerable()
@@ -57,7 +59,10 @@ Public Class Ui
                          done.Set()
                      End Try
                  End Sub)
-        If Not done.Wait(60000) Then Throw New TimeoutException("The window did not return.")
+        If Not done.Wait(60000) Then
+            stuck = True
+            Throw New TimeoutException("The window did not return; answers left: " & String.Join(", ", Answers) & "; messages: " & String.Join(" / ", Messages))
+        End If
         If failure IsNot Nothing Then Throw New Exception(failure.ToString(), failure)
         Assert.Empty(Answers)
     End Sub
@@ -111,7 +116,9 @@ Public Class Ui
                 open_form.DialogResult = DialogResult.Cancel
             Else
                 CType(field(dialog, "fileNameComboBox"), ComboBox).Text = answer
-                CType(field(dialog, "openSaveButton"), Button).PerformClick()
+                ' Posted, since the click may open a message box (overwrite?) that this tick answers.
+                Dim open_save As Button = CType(field(dialog, "openSaveButton"), Button)
+                open_form.BeginInvoke(New Action(AddressOf open_save.PerformClick))
             End If
         Next
     End Sub

@@ -53,9 +53,8 @@ Public Class Form1
             .StartInfo.RedirectStandardOutput = True
             .StartInfo.StandardOutputEncoding = New ASCIIEncoding()
             .StartInfo.FileName = lexec
-            ' The compiler runs from its own folder; the stored path comes from a file dialog, so
-            ' it contains a backslash.
-            .StartInfo.WorkingDirectory = lexec.Substring(0, lexec.LastIndexOf("\"))
+            ' The compiler runs from its own folder.
+            .StartInfo.WorkingDirectory = IO.Path.GetDirectoryName(lexec)
 
             .Start()
 
@@ -204,11 +203,11 @@ Public Class Form1
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Select Case My.Settings.game
             Case "et"
-                opedial.InitialDirectory = My.Settings.et_path.Substring(0, My.Settings.et_path.LastIndexOf("\"))
+                opedial.InitialDirectory = IO.Path.GetDirectoryName(My.Settings.et_path)
             Case "wolf"
-                opedial.InitialDirectory = My.Settings.wolf_path.Substring(0, My.Settings.wolf_path.LastIndexOf("\"))
+                opedial.InitialDirectory = IO.Path.GetDirectoryName(My.Settings.wolf_path)
             Case "quake3"
-                opedial.InitialDirectory = My.Settings.quake3_path.Substring(0, My.Settings.quake3_path.LastIndexOf("\"))
+                opedial.InitialDirectory = IO.Path.GetDirectoryName(My.Settings.quake3_path)
             Case Else
                 opedial.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.Desktop
         End Select
@@ -229,7 +228,7 @@ Public Class Form1
         argbuild.Append(My.Settings.game)
         argbuild.Append(" -fs_basepath ")
         argbuild.Append("""")
-        argbuild.Append(gamepath.Substring(0, gamepath.LastIndexOf("\")))
+        argbuild.Append(IO.Path.GetDirectoryName(gamepath))
         argbuild.Append(""" """)
         argbuild.Append(opedial.FileName)
         argbuild.Append("""")
@@ -426,9 +425,6 @@ ENCORE:
             ISONLOAD = False
             Exit Sub
         Else
-            ' Set so that a CheckedChanged raised by the Checked assignments further down is
-            ' swallowed by the branch above.
-            ISONLOAD = True
             Dim resultquestion As Integer
 
             If rbET.Checked Then
@@ -449,6 +445,9 @@ ENCORE:
             End If
 
 SHOWDIALOG:
+            ' Set so that a CheckedChanged raised by the Checked assignments further down is
+            ' swallowed by the branch above.
+            ISONLOAD = True
             ' Tag holds "title|exe"; for rbET the title becomes "open ET.exe", the file name
             ' "ET.exe" and the filter "Wolfenstein Enemy Territory main executable|ET.exe".
             opedial.Title = mlang.lang_arr("open") & " " & leradio.Tag.ToString.Substring(leradio.Tag.ToString.IndexOf("|") + 1)
@@ -587,7 +586,7 @@ ENCORE:
         Dim countpk3 As Integer = 0
         ' Example: gamepath "C:\Games\ET\ET.exe" with moddir "\etmain\" gives
         ' "C:\Games\ET\etmain\".
-        Dim fullmoddir As String = gamepath.Substring(0, gamepath.LastIndexOf("\")) & moddir
+        Dim fullmoddir As String = IO.Path.GetDirectoryName(gamepath) & moddir
 
         Dim dira As New IO.DirectoryInfo(fullmoddir)
         Dim scripts_dir As DirectoryInfo
@@ -599,6 +598,10 @@ ENCORE:
         Dim eventsHandler As New ICSharpCode.SharpZipLib.Core.CompletedFileHandler(AddressOf decompress_changed)
         Dim events As New ICSharpCode.SharpZipLib.Zip.FastZipEvents()
         events.CompletedFile = eventsHandler
+        ' Given an events object, FastZip only reports a failed write to these handlers; raising it
+        ' again lets the Catch below report it.
+        events.DirectoryFailure = AddressOf decompress_failed
+        events.FileFailure = AddressOf decompress_failed
         ' 1000 ticks is 0.1 ms.
         events.ProgressInterval = New TimeSpan(1000)
         Dim unzipper As New ICSharpCode.SharpZipLib.Zip.FastZip(events)
@@ -703,6 +706,9 @@ ENCORE:
         c_Load.pbar_sub_inc += 1
         Application.DoEvents()
 
+    End Sub
+    Private Sub decompress_failed(ByVal sender As Object, ByVal e As ScanFailureEventArgs)
+        Throw e.Exception
     End Sub
 #End Region
 
