@@ -94,6 +94,8 @@ Public Class WindowTests
         ui.Run(Sub()
                    Dim window As New Form1
                    window.Show()
+                   Assert.True(window.ClientRectangle.Contains(window.mlang.Bounds))
+                   Assert.True(window.LinkLabel1.Bottom <= window.ClientSize.Height)
                    window.mlang.sel_lang.SelectedItem = "English"
                    Assert.Equal("Browse", window.Button2.Text)
                    Assert.Equal("Change game folder", window.butchange.Text)

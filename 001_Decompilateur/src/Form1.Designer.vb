@@ -258,7 +258,6 @@ Partial Class Form1
         Me.BackColor = System.Drawing.Color.Black
         Me.BackgroundImage = My.Resources.Resources.back
         Me.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
-        Me.ClientSize = New System.Drawing.Size(658, 408)
         Me.ControlBox = False
         Me.Controls.Add(Me.Label4)
         Me.Controls.Add(Me.mlang)
@@ -283,6 +282,8 @@ Partial Class Form1
         Me.MinimizeBox = False
         Me.Name = "Form1"
         Me.Text = "Wolf:ET Decompilateur"
+        ' Set after Text: Mono sizes the frame for the caption present when ClientSize is set.
+        Me.ClientSize = New System.Drawing.Size(658, 408)
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
