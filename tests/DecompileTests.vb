@@ -33,6 +33,17 @@ Public Class DecompileTests
         Return Path.Combine(maps, "test.bsp")
     End Function
 
+    ''' <summary>Writes pak0.pk3 in the data folder, holding the given files: a path, its content, and so on.</summary>
+    Private Shared Sub pk3(ByVal etmain As String, ByVal ParamArray path_and_content() As String)
+        Dim content As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        For i As Integer = 0 To path_and_content.Length - 1 Step 2
+            Dim file As String = Path.Combine(content, path_and_content(i))
+            Directory.CreateDirectory(Path.GetDirectoryName(file))
+            IO.File.WriteAllText(file, path_and_content(i + 1))
+        Next
+        Call New FastZip().CreateZip(Path.Combine(etmain, "pak0.pk3"), content, True, "")
+    End Sub
+
     ''' <summary>Browses the file, answering the texture question, then decompiles.</summary>
     Private Shared Sub browse_and_decompile(ByVal window As Form1)
         window.Show()
@@ -83,14 +94,9 @@ Public Class DecompileTests
     Public Sub texture_support_unpacks_the_pk3s_and_lists_their_shaders()
         Dim bsp As String = game_with_bsp()
         Dim etmain As String = Path.GetDirectoryName(Path.GetDirectoryName(bsp))
-        Dim content As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-        Directory.CreateDirectory(Path.Combine(content, "textures", "test"))
-        Directory.CreateDirectory(Path.Combine(content, "scripts"))
-        Directory.CreateDirectory(Path.Combine(content, "sound"))
-        IO.File.WriteAllText(Path.Combine(content, "textures", "test", "floor.tga"), "image")
-        IO.File.WriteAllText(Path.Combine(content, "scripts", "Test_Walls.shader"), "textures/test/wall" & vbLf & "{" & vbLf & "}" & vbLf)
-        IO.File.WriteAllText(Path.Combine(content, "sound", "step.wav"), "sound")
-        Call New FastZip().CreateZip(Path.Combine(etmain, "pak0.pk3"), content, True, "")
+        pk3(etmain, "textures/test/floor.tga", "image",
+            "scripts/Test_Walls.shader", "textures/test/wall" & vbLf & "{" & vbLf & "}" & vbLf,
+            "sound/step.wav", "sound")
         Dim ui As New Ui(bsp, "yes", "ok", Path.Combine(etmain, "saved.map"), "ok")
         ui.Run(Sub()
                    Dim window As New Form1
@@ -107,10 +113,7 @@ Public Class DecompileTests
     Public Sub texture_support_stays_off_when_the_data_folder_cannot_be_written()
         Dim bsp As String = game_with_bsp()
         Dim etmain As String = Path.GetDirectoryName(Path.GetDirectoryName(bsp))
-        Dim content As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-        Directory.CreateDirectory(Path.Combine(content, "textures", "test"))
-        IO.File.WriteAllText(Path.Combine(content, "textures", "test", "floor.tga"), "image")
-        Call New FastZip().CreateZip(Path.Combine(etmain, "pak0.pk3"), content, True, "")
+        pk3(etmain, "textures/test/floor.tga", "image")
         ' A file where the textures folder should go makes the unpacking fail.
         IO.File.WriteAllText(Path.Combine(etmain, "textures"), "")
         Dim ui As New Ui(bsp, "yes", "ok", "ok", "ok")

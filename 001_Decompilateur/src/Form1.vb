@@ -707,6 +707,10 @@ ENCORE:
         Application.DoEvents()
 
     End Sub
+
+    ''' <summary>
+    ''' FastZip calls this when a folder or file cannot be written.
+    ''' </summary>
     Private Sub decompress_failed(ByVal sender As Object, ByVal e As ScanFailureEventArgs)
         Throw e.Exception
     End Sub
