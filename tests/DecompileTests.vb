@@ -44,7 +44,7 @@ Public Class DecompileTests
         Call New FastZip().CreateZip(Path.Combine(etmain, "pak0.pk3"), content, True, "")
     End Sub
 
-    ''' <summary>Browses the file, answering the texture question, then decompiles.</summary>
+    ''' <summary>Browses a file then decompiles it; the test's Ui answers the dialogs.</summary>
     Private Shared Sub browse_and_decompile(ByVal window As Form1)
         window.Show()
         window.Button2.PerformClick()

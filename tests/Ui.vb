@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports System.Threading
 
 ''' <summary>
-''' Runs window code on an STA thread of its own and answers, in order, the message boxes and
+''' Runs window code on the tests' one STA thread and answers, in order, the message boxes and
 ''' file dialogs that it opens, as a user would: a path typed in the file name box then Open,
 ''' or a button of the message box.
 ''' </summary>
@@ -23,8 +23,8 @@ Public Class Ui
     End Sub
 
     ''' <summary>
-    ''' All window work runs on one STA thread, as in the program: Mono's X11 driver sends
-    ''' Application.Exit's quit message to the first thread that showed a window.
+    ''' All window work runs on one STA thread, as in the program, where every window lives on
+    ''' the thread that started it. After a window that does not return, the others fail at once.
     ''' </summary>
     Private Shared ReadOnly work As New Concurrent.BlockingCollection(Of Action)
     Private Shared ui_thread As Thread

@@ -42,15 +42,19 @@ Public Class WindowTests
         Assert.Empty(ui.Messages)
     End Sub
 
+    ''' <summary>A language file in the Resources folder beside the program.</summary>
+    Private Shared Function language_path(ByVal name As String) As String
+        Return Path.Combine(Path.GetDirectoryName(GetType(Form1).Assembly.Location), "Resources", name & ".ini")
+    End Function
+
     ''' <summary>Writes a language file beside the program for one test; the caller deletes it.</summary>
     Private Shared Function language_file(ByVal name As String, ByVal lines As IEnumerable(Of String)) As String
-        Dim file As String = Path.Combine(Path.GetDirectoryName(GetType(Form1).Assembly.Location), "Resources", name & ".ini")
-        IO.File.WriteAllLines(file, lines)
-        Return file
+        IO.File.WriteAllLines(language_path(name), lines)
+        Return language_path(name)
     End Function
 
     Private Shared Function french() As String()
-        Return IO.File.ReadAllLines(Path.Combine(Path.GetDirectoryName(GetType(Form1).Assembly.Location), "Resources", "Francais.ini"))
+        Return IO.File.ReadAllLines(language_path("Francais"))
     End Function
 
     <Fact>
