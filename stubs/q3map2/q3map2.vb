@@ -50,7 +50,7 @@ Module q3map2
             Return fail(bsp & " has a lump outside the file")
         End If
 
-        Dim datadir As String = Path.Combine(basepath, If(game = "et", "etmain", If(game = "wolf", "main", "baseq3")))
+        Dim datadir As String = Path.Combine(basepath, If(game = "et", "etmain", If(game = "wolf", "Main", "baseq3")))
         Dim scripted As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
         If Directory.Exists(Path.Combine(datadir, "scripts")) Then
             For Each script As String In Directory.GetFiles(Path.Combine(datadir, "scripts"), "*.shader")
