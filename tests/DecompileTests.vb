@@ -128,22 +128,28 @@ Public Class DecompileTests
     End Sub
 
     <Fact>
-    Public Sub the_radio_buttons_switch_to_a_stored_game_then_ask_for_a_missing_one()
-        WindowTests.stored_et()
+    Public Sub the_radio_buttons_switch_to_a_stored_game_then_ask_for_a_missing_one_and_unpack_its_textures()
+        Dim bsp As String = game_with_bsp()
         Dim wolf As String = WindowTests.game_exe("WolfSP.exe")
         Dim quake3 As String = WindowTests.game_exe("quake3.exe")
+        Dim baseq3 As String = Path.Combine(Path.GetDirectoryName(quake3), "baseq3")
+        Directory.CreateDirectory(baseq3)
+        pk3(baseq3, "scripts/q3.shader", "textures/q3/wall" & vbLf & "{" & vbLf & "}" & vbLf)
         Settings.Default.wolf_path = wolf
-        Dim ui As New Ui(WindowTests.game_exe("doom.exe"), "ok", quake3, "no")
+        ' After a browse answered No, switching game must still unpack the new game's textures.
+        Dim ui As New Ui(bsp, "no", "ok", WindowTests.game_exe("doom.exe"), "ok", quake3, "yes")
         ui.Run(Sub()
                    Dim window As New Form1
                    window.Show()
+                   window.Button2.PerformClick()
                    window.rbRTCW.PerformClick()
                    Assert.Equal("wolf", Settings.Default.game)
                    window.rbQ3.PerformClick()
                End Sub)
-        Assert.Equal({"Jeu non supporte"}, ui.Messages.Take(1))
+        Assert.Equal("Jeu non supporte", ui.Messages(2))
         Assert.Equal("quake3", Settings.Default.game)
         Assert.Equal(quake3, Settings.Default.quake3_path)
+        Assert.True(IO.File.Exists(Path.Combine(baseq3, "scripts", "shaderlist.txt")))
     End Sub
 
     <Fact>

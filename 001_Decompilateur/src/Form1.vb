@@ -426,6 +426,8 @@ ENCORE:
             Exit Sub
         Else
             Dim resultquestion As Integer
+            ' Reset so that the new game's textures can be unpacked, here or at its next browse.
+            TEXTURESLOADED = False
 
             If rbET.Checked Then
                 If Not IO.File.Exists(My.Settings.et_path) Then GoTo SHOWDIALOG
@@ -512,8 +514,6 @@ TCHAOMOD:
                 GoTo TCHAOMOD
             End If
 
-            ' Reset so the next game change asks again about texture support.
-            TEXTURESLOADED = False
         End If
 
 
