@@ -47,16 +47,6 @@ Public Class WindowTests
         Return Path.Combine(Path.GetDirectoryName(GetType(Form1).Assembly.Location), "Resources", name & ".ini")
     End Function
 
-    ''' <summary>Writes a language file beside the program for one test; the caller deletes it.</summary>
-    Private Shared Function language_file(ByVal name As String, ByVal lines As IEnumerable(Of String)) As String
-        IO.File.WriteAllLines(language_path(name), lines)
-        Return language_path(name)
-    End Function
-
-    Private Shared Function french() As String()
-        Return IO.File.ReadAllLines(language_path("Francais"))
-    End Function
-
     <Fact>
     Public Sub first_start_stores_q3map2_and_the_game_and_refuses_an_unsupported_one()
         Dim q3map2 As String = game_exe("q3map2.exe")
@@ -109,7 +99,8 @@ Public Class WindowTests
 
     <Fact>
     Public Sub a_language_file_without_38_lines_gives_the_error_and_closes_the_window()
-        Dim file As String = language_file("Court", french().Concat({"[extra]ligne de trop"}))
+        Dim file As String = language_path("Court")
+        IO.File.WriteAllLines(file, IO.File.ReadAllLines(language_path("Francais")).Concat({"[extra]ligne de trop"}))
         stored_et("Court")
         Dim ui As New Ui("ok")
         Try

@@ -513,7 +513,6 @@ TCHAOMOD:
                 MsgBox(mlang.lang_arr("unsupported game"))
                 GoTo TCHAOMOD
             End If
-
         End If
 
 

@@ -44,11 +44,10 @@ Module q3map2
         End If
         Console.WriteLine("IBSP version " & BitConverter.ToInt32(data, 4))
 
-        Dim entities As String = Nothing
-        Dim shaders As Byte() = Nothing
-        If Not read_lump(data, LUMP_ENTITIES, entities, Nothing) OrElse Not read_lump(data, LUMP_SHADERS, Nothing, shaders) Then
-            Return fail(bsp & " has a lump outside the file")
-        End If
+        Dim entity_lump As Byte() = read_lump(data, LUMP_ENTITIES)
+        Dim shaders As Byte() = read_lump(data, LUMP_SHADERS)
+        If entity_lump Is Nothing OrElse shaders Is Nothing Then Return fail(bsp & " has a lump outside the file")
+        Dim entities As String = Encoding.ASCII.GetString(entity_lump).TrimEnd(Chr(0))
 
         Dim datadir As String = Path.Combine(basepath, If(game = "et", "etmain", If(game = "wolf", "Main", "baseq3")))
         Dim scripted As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
@@ -75,15 +74,14 @@ Module q3map2
         Return 0
     End Function
 
-    ''' <summary>Reads one lump of the header's directory as text or bytes; False when it lies outside the file.</summary>
-    Private Function read_lump(ByVal data() As Byte, ByVal lump As Integer, ByRef text As String, ByRef bytes() As Byte) As Boolean
+    ''' <summary>The bytes of one lump of the header's directory; Nothing when it lies outside the file.</summary>
+    Private Function read_lump(ByVal data() As Byte, ByVal lump As Integer) As Byte()
         Dim offset As Integer = BitConverter.ToInt32(data, 8 + lump * 8)
         Dim length As Integer = BitConverter.ToInt32(data, 12 + lump * 8)
-        If offset < 0 OrElse length < 0 OrElse offset + length > data.Length Then Return False
-        bytes = New Byte(length - 1) {}
+        If offset < 0 OrElse length < 0 OrElse offset + length > data.Length Then Return Nothing
+        Dim bytes(length - 1) As Byte
         Array.Copy(data, offset, bytes, 0, length)
-        text = Encoding.ASCII.GetString(bytes).TrimEnd(Chr(0))
-        Return True
+        Return bytes
     End Function
 
     Private Function fail(ByVal reason As String) As Integer
