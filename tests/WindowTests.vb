@@ -83,24 +83,33 @@ Public Class WindowTests
 
     <Fact>
     Public Sub picking_a_language_relabels_the_window_and_keeps_the_choice()
+        ' A language file saved as usual text, accents included.
+        Dim file As String = language_path("Accents")
+        IO.File.WriteAllLines(file, IO.File.ReadAllLines(language_path("Francais")).Select(Function(line) line.Replace("repertoire", "répertoire")))
         stored_et()
         Dim ui As New Ui()
-        ui.Run(Sub()
-                   Dim window As New Form1
-                   window.Show()
-                   Assert.True(window.ClientRectangle.Contains(window.mlang.Bounds))
-                   Assert.True(window.LinkLabel1.Bottom <= window.ClientSize.Height)
-                   window.mlang.sel_lang.SelectedItem = "English"
-                   Assert.Equal("Browse", window.Button2.Text)
-                   Assert.Equal("Change game folder", window.butchange.Text)
-               End Sub)
+        Try
+            ui.Run(Sub()
+                       Dim window As New Form1
+                       window.Show()
+                       Assert.True(window.ClientRectangle.Contains(window.mlang.Bounds))
+                       Assert.True(window.LinkLabel1.Bottom <= window.ClientSize.Height)
+                       window.mlang.sel_lang.SelectedItem = "Accents"
+                       Assert.Equal("Changer de répertoire", window.butchange.Text)
+                       window.mlang.sel_lang.SelectedItem = "English"
+                       Assert.Equal("Browse", window.Button2.Text)
+                       Assert.Equal("Change game folder", window.butchange.Text)
+                   End Sub)
+        Finally
+            IO.File.Delete(file)
+        End Try
         Assert.Equal("English", Settings.Default.lang)
     End Sub
 
     <Fact>
     Public Sub a_language_file_without_38_lines_gives_the_error_and_closes_the_window()
         Dim file As String = language_path("Court")
-        IO.File.WriteAllLines(file, IO.File.ReadAllLines(language_path("Francais")).Concat({"[extra]ligne de trop"}))
+        IO.File.WriteAllLines(file, IO.File.ReadAllLines(language_path("Francais")).Concat({"[extra]ligne de trop", ""}))
         stored_et("Court")
         Dim ui As New Ui("ok")
         Try

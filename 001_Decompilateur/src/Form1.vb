@@ -629,6 +629,7 @@ ENCORE:
                 unzip.CloseEntry()
                 myentry = unzip.GetNextEntry
             Loop
+            unzip.Close()
 
             mefilesource = New FileStream(pk3.FullName, FileMode.Open, FileAccess.Read, FileShare.Read)
             unzip = New ZipInputStream(mefilesource)
@@ -657,6 +658,8 @@ ENCORE:
                     unzip.CloseEntry()
                     unzip.Close()
                     c_Load.Visible = False
+                    Button2.Enabled = True
+                    butchange.Enabled = True
                     Exit Sub
                 End Try
             End If

@@ -22,12 +22,13 @@ Public Class lang_choose
         sel_lang.SelectedItem = My.Settings.lang
     End Sub
     Private Sub load_langfile(ByVal file As String)
-        Dim lignes As String() = callaZa.file.get_datas.read_to_array(file, New System.Text.UTF7Encoding, 0, 0, False)
-        ' Any count but 38 resets lang to Francais and raises doquit; parsing still continues.
+        Dim lignes As String() = callaZa.file.get_datas.read_to_array(file, System.Text.Encoding.Default, 0, 0, False)
+        ' Any count but 38 resets lang to Francais and raises doquit; parsing goes on with Francais.ini.
         If lignes.Length <> 38 Then
             MsgBox("Error with language file." & vbCrLf & "It must contain 38 fields.", MsgBoxStyle.Critical, "Critical error")
             My.Settings.lang = "Francais"
             RaiseEvent doquit()
+            lignes = callaZa.file.get_datas.read_to_array(My.Application.Info.DirectoryPath & "\Resources\Francais.ini", System.Text.Encoding.Default, 0, 0, False)
         End If
         For Each ligne In lignes
             ' Lines are "[key]value": "[ok]Valider" stores ok = "Valider". A line without "]"

@@ -44,8 +44,9 @@ Namespace My
         Private Sub MyApplication_UnhandledException(ByVal sender As Object, ByVal e As Microsoft.VisualBasic.ApplicationServices.UnhandledExceptionEventArgs) Handles Me.UnhandledException
             ' The details go to the clipboard before the message box, so they are kept even if the
             ' box is simply dismissed.
-            My.Computer.Clipboard.SetText("Données du crash : " & vbCrLf & vbCrLf & " Message :" & e.Exception.Message & vbCrLf & vbCrLf & "stacktrace :" & vbCrLf & e.Exception.StackTrace & vbCrLf & vbCrLf & "Exception data :" & vbCrLf & e.Exception.Data.ToString())
-            MsgBox("Decompilateur crashed." & vbCrLf & "Editeur apologize for whole disagrements." & vbCrLf & "Please contact us :" & vbCrLf & "Web site : www.editeur.example" & vbCrLf & "mail : support@editeur.example" & vbCrLf & vbCrLf & "Crash datas (copied in your clipboard) : " & vbCrLf & vbCrLf & " Message :" & e.Exception.Message & vbCrLf & vbCrLf & "stacktrace :" & vbCrLf & e.Exception.StackTrace & vbCrLf & vbCrLf & "Exception data :" & vbCrLf & e.Exception.Data.ToString(), MsgBoxStyle.Critical, "Crash !")
+            Dim datas As String = String.Join(vbCrLf, From key As Object In e.Exception.Data.Keys Select key & " : " & e.Exception.Data(key))
+            My.Computer.Clipboard.SetText("Données du crash : " & vbCrLf & vbCrLf & " Message :" & e.Exception.Message & vbCrLf & vbCrLf & "stacktrace :" & vbCrLf & e.Exception.StackTrace & vbCrLf & vbCrLf & "Exception data :" & vbCrLf & datas)
+            MsgBox("Decompilateur crashed." & vbCrLf & "Editeur apologize for whole disagrements." & vbCrLf & "Please contact us :" & vbCrLf & "Web site : www.editeur.example" & vbCrLf & "mail : support@editeur.example" & vbCrLf & vbCrLf & "Crash datas (copied in your clipboard) : " & vbCrLf & vbCrLf & " Message :" & e.Exception.Message & vbCrLf & vbCrLf & "stacktrace :" & vbCrLf & e.Exception.StackTrace & vbCrLf & vbCrLf & "Exception data :" & vbCrLf & datas, MsgBoxStyle.Critical, "Crash !")
             ' The application ends once the box closes.
             e.ExitApplication = True
         End Sub
