@@ -27,6 +27,8 @@ Public Class CallazaTests
         Dim file As String = temp_file("seta name ""Nemo""", "bind a ""say Bonjour""", "bind b ""say bonjour""")
         Assert.Equal(3, get_datas.find_line(file, "bonjour"))
         Assert.Equal(2, get_datas.find_line(file, "bonjour", True))
+        Assert.Equal(2, get_datas.find_line(file, "BONJOUR", True))
+        IO.File.WriteAllText(file, "")
         Assert.Equal(0, get_datas.find_line(file, "kill"))
     End Sub
 
@@ -57,7 +59,7 @@ Public Class CallazaTests
             RemoveHandler get_infos.directory_changed, handler
         End Try
         Assert.Equal({Path.Combine(root, "maps", "old", "deep.bsp"), Path.Combine(root, "top.bsp")}, found)
-        Assert.Equal({root, Path.Combine(root, "maps")}, visited)
+        Assert.Equal({Path.Combine(root, "maps"), Path.Combine(root, "maps", "old")}, visited)
     End Sub
 
     <Fact>
@@ -87,11 +89,11 @@ Public Class CallazaTests
 
     <Fact>
     Public Sub cvars_values_splits_names_and_values()
-        Dim cvar(2) As String
-        Dim value(2) As String
-        parse.separate.cvars_values({"name = Nemo", "com_maxfps = 125", "developer"}, cvar, value)
-        Assert.Equal({"name", "com_maxfps", "developer"}, cvar)
-        Assert.Equal({"Nemo", "125", ""}, value)
+        Dim cvar(3) As String
+        Dim value(3) As String
+        parse.separate.cvars_values({"name = Nemo", "com_maxfps = 125", "developer", "r_mode=4"}, cvar, value)
+        Assert.Equal({"name", "com_maxfps", "developer", "r_mode"}, cvar)
+        Assert.Equal({"Nemo", "125", "", "4"}, value)
     End Sub
 
     <Fact>
@@ -143,6 +145,12 @@ Public Class CallazaTests
         End Try
         Assert.Equal("version 2", IO.File.ReadAllText(local))
         Assert.Equal({"version 1"}, IO.File.ReadAllLines(local & ".old"))
+        ' The server is gone: the update fails and the current file is put back.
+        Dim result As String = Nothing
+        Dim ui As New Ui("ok")
+        ui.Run(Sub() result = update.fromweb.file("http://127.0.0.1:" & port & "/touches.txt", local))
+        Assert.Equal("error", result)
+        Assert.Equal("version 2", IO.File.ReadAllText(local))
     End Sub
 
 End Class

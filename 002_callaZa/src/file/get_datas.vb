@@ -134,7 +134,8 @@ Ligne_vide:
         If lowered Then  'isensible à la casse
             While i < stock
                 buff = read.ReadLine.ToLower()  'lecture des lignes et renvoi quand trouve
-                If buff.Contains(line) Then
+                If buff.Contains(line.ToLower()) Then
+                    read.Close()
                     Return i + 1
                 End If
                 i = i + 1
@@ -143,6 +144,7 @@ Ligne_vide:
             While i < stock
                 buff = read.ReadLine
                 If buff.Contains(line) Then  'lecture des lignes et renvoi quand trouvé
+                    read.Close()
                     Return i + 1
                 End If
                 i = i + 1

@@ -55,7 +55,7 @@ Public Class get_infos
         Try
             subdirs = start.GetDirectories() 'récuperation des sous dossiers
             For Each search_sub In subdirs  'fouiller ces sous dossiers...
-                RaiseEvent directory_changed(path)  'appel de l'event
+                RaiseEvent directory_changed(search_sub.FullName)  'appel de l'event
                 find_files(search_sub.FullName, pattern, found)  'tout en renvoyant les résultats au tableau
             Next
 

@@ -133,7 +133,7 @@ Public Class validate
                                     iqv += 1
                                 End If
                             Next
-                            If iqv < 3 Then
+                            If iqv = 2 Then
                                 Return "Valide"
                             Else
                                 Return "Nombre de guillemets incorrect"
@@ -208,6 +208,7 @@ Public Class validate
             nombre_lignes += 1
             ligne = file.ReadLine()
         Loop
+        file.Close()
 
         Return touches
 

@@ -12,6 +12,7 @@ Public Class fromweb
     Public Shared Function file(ByVal url As String, ByVal local As String) As String
 
         'création de la sauvergarde
+        Dim sauvegarde As Boolean = IO.File.Exists(local)
         If IO.File.Exists(local) Then  'on teste si le fichier existe
             If IO.File.Exists(local & ".old") Then  'et si un .old existe, on le supprime
                 Try
@@ -39,11 +40,13 @@ Public Class fromweb
         End If
 
         'fonction de téléchargement du fichier
-        Dim url_file As New Uri(url)
+        Dim url_file As Uri
         Try
+            url_file = New Uri(url)
             My.Computer.Network.DownloadFile(url_file, local, "", "", False, 25000, False, FileIO.UICancelOption.ThrowException)  'téléchargement du fichier
         Catch ex As Exception
-            MsgBox("Update cancelled.", MsgBoxStyle.OkOnly, "Information")
+            If sauvegarde Then IO.File.Copy(local & ".old", local, True) 'on remet le fichier sauvegardé
+            MsgBox("Update cancelled." & vbCrLf & vbCrLf & "Error : " & vbCrLf & ex.Message, MsgBoxStyle.OkOnly, "Information")
             Return "error" 'on quitte la fonction avec une erreur
         End Try
         url_file = Nothing
