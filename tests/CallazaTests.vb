@@ -28,8 +28,8 @@ Public Class CallazaTests
         Assert.Equal(3, get_datas.find_line(file, "bonjour"))
         Assert.Equal(2, get_datas.find_line(file, "bonjour", True))
         Assert.Equal(2, get_datas.find_line(file, "BONJOUR", True))
-        IO.File.WriteAllText(file, "")
         Assert.Equal(0, get_datas.find_line(file, "kill"))
+        IO.File.WriteAllText(file, "")
     End Sub
 
     <Fact>

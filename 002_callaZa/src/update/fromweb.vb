@@ -13,7 +13,7 @@ Public Class fromweb
 
         'création de la sauvergarde
         Dim sauvegarde As Boolean = IO.File.Exists(local)
-        If IO.File.Exists(local) Then  'on teste si le fichier existe
+        If sauvegarde Then  'on teste si le fichier existe
             If IO.File.Exists(local & ".old") Then  'et si un .old existe, on le supprime
                 Try
                     IO.File.Delete(local & ".old")
