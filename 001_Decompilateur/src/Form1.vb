@@ -455,18 +455,18 @@ SHOWDIALOG:
             opedial.Title = mlang.lang_arr("open") & " " & leradio.Tag.ToString.Substring(leradio.Tag.ToString.IndexOf("|") + 1)
             opedial.FileName = leradio.Tag.ToString.Substring(leradio.Tag.ToString.IndexOf("|") + 1)
             opedial.Filter = leradio.Tag.ToString.Substring(0, leradio.Tag.ToString.IndexOf("|")) & " main executable" & leradio.Tag.ToString.Substring(leradio.Tag.ToString.IndexOf("|"))
-TCHAOMOD:
+ENCORE:
             resultquestion = opedial.ShowDialog
 
-            ' 2 is DialogResult.Cancel; on cancel gamepath keeps its earlier value, and each
-            ' branch returns before asking about textures.
-            If Not resultquestion = 2 Then gamepath = opedial.FileName
+            ' On cancel gamepath keeps its earlier value, and each branch returns before asking about
+            ' textures.
+            If Not resultquestion = Windows.Forms.DialogResult.Cancel Then gamepath = opedial.FileName
             If gamepath.Contains("ET.exe") Then
                 My.Settings.game = "et"
                 My.Settings.et_path = gamepath
                 rbET.Checked = True
                 ISONLOAD = False
-                If resultquestion = 2 Then Return
+                If resultquestion = Windows.Forms.DialogResult.Cancel Then Return
                 Dim rep As Integer = MsgBox(mlang.lang_arr("activate texture support") & " ?" & vbCrLf & vbCrLf & _
                     "Notes : " & mlang.lang_arr("note texture") & "." & vbCrLf & _
                     mlang.lang_arr("more files more time"), MsgBoxStyle.YesNo, mlang.lang_arr("texture support"))
@@ -482,7 +482,7 @@ TCHAOMOD:
                 My.Settings.wolf_path = gamepath
                 rbRTCW.Checked = True
                 ISONLOAD = False
-                If resultquestion = 2 Then Return
+                If resultquestion = Windows.Forms.DialogResult.Cancel Then Return
                 Dim rep As Integer = MsgBox(mlang.lang_arr("activate texture support") & " ?" & vbCrLf & vbCrLf & _
                     "Notes : " & mlang.lang_arr("note texture") & "." & vbCrLf & _
                     mlang.lang_arr("more files more time"), MsgBoxStyle.YesNo, mlang.lang_arr("texture support"))
@@ -498,7 +498,7 @@ TCHAOMOD:
                 My.Settings.quake3_path = gamepath
                 rbQ3.Checked = True
                 ISONLOAD = False
-                If resultquestion = 2 Then Return
+                If resultquestion = Windows.Forms.DialogResult.Cancel Then Return
                 Dim rep As Integer = MsgBox(mlang.lang_arr("activate texture support") & " ?" & vbCrLf & vbCrLf & _
                     "Notes : " & mlang.lang_arr("note texture") & "." & vbCrLf & _
                     mlang.lang_arr("more files more time"), MsgBoxStyle.YesNo, mlang.lang_arr("texture support"))
@@ -511,7 +511,7 @@ TCHAOMOD:
 
             Else
                 MsgBox(mlang.lang_arr("unsupported game"))
-                GoTo TCHAOMOD
+                GoTo ENCORE
             End If
         End If
 
