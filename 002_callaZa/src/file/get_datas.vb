@@ -46,7 +46,6 @@ Public Class get_datas
             Dim i As Integer = 0  'entier de compte de la ligne dans le tableau
             Dim ivide As Integer = 0  'entier de balayage des lignes vides ultérieures
             Dim cc As New UnicodeEncoding  'encodeur (pour conversion des caracteres accentues)
-            Dim cb(0) As Byte  'tableau de transfert d'encodage
 
             ligne = file.ReadLine()
             If lowered = False Then  'traitement normal
@@ -107,7 +106,6 @@ Public Class get_datas
         'ouverture en lecture du fichier
         Dim fs As New IO.FileStream(file, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
         Dim read As New IO.StreamReader(fs)
-        Dim nb_lines As Integer
         Dim buff As String
         Dim stock As Integer
         Dim ligne As String = ""
@@ -157,7 +155,7 @@ Ligne_vide:
         read.Close()
         fs.Close()
 
-        Return nb_lines
+        Return 0
 
     End Function
 #End Region

@@ -12,8 +12,6 @@ Public Class get_infos
             Dim fs As New IO.FileStream(file, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
             Dim read As New IO.StreamReader(fs)
             Dim nb_lines As Integer
-            Dim stock As Integer
-            stock = 0
             While Not IsNothing(read.ReadLine)  'on compte le nombre de lignes
                 nb_lines = nb_lines + 1
             End While

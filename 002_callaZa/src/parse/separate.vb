@@ -24,7 +24,7 @@ Public Class separate
         For i = 0 To src.Length - 1
             If src(i).Contains("=") Then
                 cvar(i) = src(i).Substring(0, src(i).IndexOfAny({" "c, "="c}))
-                value(i) = src(i).Substring(src(i).IndexOf("=") + 1).Trim(CChar(" "))
+                value(i) = src(i).Substring(src(i).IndexOf("=") + 1).Trim(" "c)
             Else
                 cvar(i) = src(i)
                 value(i) = ""

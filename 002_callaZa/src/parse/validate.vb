@@ -28,10 +28,10 @@ Public Class validate
         If source.Contains("//") Then  'on enlève les déclaration de commentaire (//) et ce qui suit
             source = source.Substring(0, source.IndexOf("//"))
         End If
-        source = source.Replace(CChar(vbTab), " ")  'remplacement des tabulations par des espaces
+        source = source.Replace(vbTab, " ")  'remplacement des tabulations par des espaces
 
-        source = source.TrimEnd(CChar(" "))  'on enlève les espaces
-        source = source.TrimStart(CChar(" "))
+        source = source.TrimEnd(" "c)  'on enlève les espaces
+        source = source.TrimStart(" "c)
         While source.Contains("  ")  'on enlève tous les espaces multiples finissant par un seul
             source = source.Replace("  ", " ")
         End While
@@ -116,8 +116,8 @@ Public Class validate
         If source.Contains("//") Then  'on enlève les déclaration de commentaire (//) et ce qui suit
             source = source.Substring(0, source.IndexOf("//"))
         End If
-        source = source.TrimEnd(CChar(" "))  'on enlève les espaces
-        source = source.TrimStart(CChar(" "))
+        source = source.TrimEnd(" "c)  'on enlève les espaces
+        source = source.TrimStart(" "c)
         Dim i As Integer = 0
         Dim iqv As Integer = 0
 
@@ -174,9 +174,9 @@ Public Class validate
         If keys(0) Is Nothing Then
             keys = read_keys()
         End If
-        Dim mibase As Short = 0
-        For mibase = 0 To CShort(keys.Length - 1)
-            If keys(mibase) = key Then
+        Dim i As Integer = 0
+        For i = 0 To keys.Length - 1
+            If keys(i) = key Then
                 Return True
             End If
         Next
