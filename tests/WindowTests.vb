@@ -2,7 +2,7 @@ Imports Decompilateur
 Imports Settings = Decompilateur.My.MySettings
 
 ''' <summary>
-''' The main window's jobs, run through Form1 as the program shows it, with the dialogs answered
+''' The main window's work, run through Form1 as the program shows it, with the dialogs answered
 ''' by the test.
 ''' </summary>
 Public Class WindowTests
